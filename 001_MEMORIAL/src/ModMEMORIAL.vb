@@ -1,6 +1,6 @@
 Imports System.Globalization
 
-Module ModMEMORIAL
+Public Module ModMEMORIAL
     Public K_MEMREG As Microsoft.Win32.RegistryKey
     Public K_MICREG As Microsoft.Win32.RegistryKey
     Public MICREG As String = "Software\Valnero"
