@@ -1,5 +1,7 @@
 using Microsoft.VisualBasic;
+using MEMORIAL;
 using Microsoft.VisualBasic.CompilerServices;
+using Microsoft.Win32;
 using System;
 using System.Collections.Generic;
 using System.Runtime.CompilerServices;
@@ -10,6 +12,27 @@ namespace MEMORIALGERAL
 {
     public partial class FormMEMORIAL : Form
     {
+        private bool XFLAGVERIFICA;
+        private readonly string[] XLPONTO = new string[5], XLSITUA = new string[6], XLSITUAX = new string[6],
+            XLCONFRO = new string[5], XLCONFROX = new string[5], XLDATUM = new string[4], XLMC = new string[8],
+            XLESC = new string[20], XLFOR = new string[6], XLNCDA = new string[6], XLNCDD = new string[5],
+            XLNCDC = new string[7], XLMODMEM = new string[33];
+        internal int IDATUM, VIXTIPO, NCDA, NCDD, NCDC, XNPT, ILBP;
+        internal string XDATUM;
+        // The points of the boundary with their UTM N and E; the last point repeats the first.
+        internal string[] XPONTO = new string[0];
+        private double[] XUTMN, XUTME;
+        private ControlPlaces[] CtrlPos;
+
+        private struct ControlPlaces
+        {
+            public Control Contrl;
+            public int Left, Top, Width, Height;
+        }
+
+        // The choices kept under MEMREG, each in the combo beside its value name.
+        private ComboBox[] VARCOMBOS => new[] { ComboBox3, ComboBox4, ComboBox5, ComboBox6, ComboBox7, ComboBox8, ComboBox9, ComboBox11, ComboBox10 };
+        private static readonly string[] VARNOMES = { "HEMISFERIO", "MC", "ESCALA", "FOLHA", "DATUM", "NCDD", "NCDC", "NCDA", "MODELO" };
 
         private void FormMEMORIAL_Load(object sender, EventArgs e)
         {
@@ -20,6 +43,7 @@ namespace MEMORIALGERAL
             XLPONTO[2] = "V-Vertice";
             XLPONTO[3] = "O-Paralelo";
             XLPONTO[4] = "R-Registro";
+            ComboBox1.Items.AddRange((Object[])XLPONTO);
 
             XLSITUA[0] = "Estrada";
             XLSITUA[1] = "Corrego";
@@ -27,6 +51,7 @@ namespace MEMORIALGERAL
             XLSITUA[3] = "Propriedade";
             XLSITUA[4] = "Propriedade e Propriedade";
             XLSITUA[5] = "Outros";
+            ComboBox2.Items.AddRange((Object[])XLSITUA);
 
             XLSITUAX[0] = " no limite da faixa de domínio da Estrada XXXX, que liga XXXX e YYYYY ";
             XLSITUAX[1] = " na margem esquerda do Córrego XXXX ";
@@ -282,6 +307,124 @@ namespace MEMORIALGERAL
             NCDC = ComboBox9.SelectedIndex;
             // This digit count only affects the point list, so the perimeter is not redrawn.
             LBPONTOS_ATUALIZA();
+        }
+
+        /// <summary>
+        /// Reads the polygon that the parent program leaves under MICREG (NPT, then PONTOn, Nn and En
+        /// for each vertex), then the choices saved under MEMREG; a value that is not there leaves the
+        /// default.
+        /// </summary>
+        public void SUB_MEMORIAL_LE_VAR()
+        {
+            ModMEMORIAL.K_MICREG = Registry.CurrentUser.OpenSubKey(ModMEMORIAL.MICREG);
+            int N = ModMEMORIAL.K_MICREG == null ? 0 : Convert.ToInt32(ModMEMORIAL.K_MICREG.GetValue("NPT", 0));
+            XNPT = N > 0 ? N + 1 : 0;
+            XPONTO = new string[XNPT];
+            XUTMN = new double[XNPT];
+            XUTME = new double[XNPT];
+            for (int I = 0; I < XNPT; I++)
+            {
+                XPONTO[I] = Convert.ToString(ModMEMORIAL.K_MICREG.GetValue("PONTO" + I % N));
+                XUTMN[I] = Conversion.Val(ModMEMORIAL.K_MICREG.GetValue("N" + I % N));
+                XUTME[I] = Conversion.Val(ModMEMORIAL.K_MICREG.GetValue("E" + I % N));
+            }
+            ModMEMORIAL.K_MEMREG = Registry.CurrentUser.CreateSubKey(ModMEMORIAL.MEMREG);
+            for (int I = 0; I < VARNOMES.Length; I++)
+            {
+                object V = ModMEMORIAL.K_MEMREG.GetValue(VARNOMES[I]);
+                if (V != null)
+                    VARCOMBOS[I].Text = V.ToString();
+            }
+            LBPONTOS_ATUALIZA();
+            SUB_PERIMETRO();
+        }
+
+        public void SUB_MEMORIAL_GR_VAR()
+        {
+            for (int I = 0; I < VARNOMES.Length; I++)
+                ModMEMORIAL.K_MEMREG.SetValue(VARNOMES[I], VARCOMBOS[I].Text);
+        }
+
+        private void FormMEMORIAL_FormClosing(object sender, FormClosingEventArgs e)
+        {
+            SUB_MEMORIAL_GR_VAR();
+            ModMEMORIAL.K_MEMREG.Close();
+            ModMEMORIAL.K_MICREG?.Close();
+        }
+
+        private void SetForegroundWindow(IntPtr hWnd)
+        {
+            Activate();
+        }
+
+        private double DISTANCIA(int I)
+        {
+            return Math.Sqrt(Math.Pow(XUTMN[I + 1] - XUTMN[I], 2) + Math.Pow(XUTME[I + 1] - XUTME[I], 2));
+        }
+
+        /// <summary>
+        /// Azimuth from point I to the next in degrees, minutes and seconds with NCDA decimals of a
+        /// second; NCDA -1 rounds it to whole minutes.
+        /// </summary>
+        private string AZIMUTE(int I)
+        {
+            double AZ = (Math.Atan2(XUTME[I + 1] - XUTME[I], XUTMN[I + 1] - XUTMN[I]) * 180.0 / Math.PI + 360.0) % 360.0;
+            double S = NCDA < 0 ? Math.Round(AZ * 60.0) * 60.0 : Math.Round(AZ * 3600.0, NCDA);
+            int G = (int)(S / 3600.0);
+            int M = (int)(S / 60.0) % 60;
+            S -= G * 3600 + M * 60;
+            string X = G + "°" + M.ToString("00") + "'";
+            return NCDA < 0 ? X : X + (S < 10 ? "0" : "") + ModMEMORIAL.CONVNUMMIL(S, NCDA) + "\"";
+        }
+
+        /// <summary>
+        /// Refills LBPONTOS with a line a point: its name, N and E, and the azimuth and distance to the
+        /// next point. The chosen line stays chosen.
+        /// </summary>
+        public void LBPONTOS_ATUALIZA()
+        {
+            int K = ILBP;
+            LBPONTOS.Items.Clear();
+            for (int I = 0; I < XNPT; I++)
+            {
+                string X = XPONTO[I].PadRight(10) + "N " + ModMEMORIAL.CONVNUMMIL(XUTMN[I], NCDC).PadLeft(16) + "  E " + ModMEMORIAL.CONVNUMMIL(XUTME[I], NCDC).PadLeft(14);
+                if (I < XNPT - 1)
+                    X += "  Az " + AZIMUTE(I).PadLeft(16) + "  D " + ModMEMORIAL.CONVNUMMIL(DISTANCIA(I), NCDD).PadLeft(12);
+                LBPONTOS.Items.Add(X);
+            }
+            if (K < XNPT)
+                LBPONTOS.SelectedIndex = K;
+        }
+
+        private void LBPONTOS_SelectedIndexChanged(object sender, EventArgs e)
+        {
+            if (LBPONTOS.SelectedIndex < 0)
+                return;
+            ILBP = LBPONTOS.SelectedIndex;
+            TXTPONTO.Text = XPONTO[ILBP];
+        }
+
+        /// <summary>
+        /// Shows the sum of the distances around the closed boundary.
+        /// </summary>
+        public void SUB_PERIMETRO()
+        {
+            double P = 0;
+            for (int I = 0; I < XNPT - 1; I++)
+                P += DISTANCIA(I);
+            TXTPERIMETRO.Text = ModMEMORIAL.CONVNUMMIL(P, NCDD);
+        }
+
+        /// <summary>
+        /// Scales each control's recorded bounds by the form's size against its recorded size.
+        /// </summary>
+        private void FormMEMORIAL_Resize(object sender, EventArgs e)
+        {
+            if (CtrlPos == null)
+                return;
+            ControlPlaces F = CtrlPos[CtrlPos.Length - 1];
+            foreach (ControlPlaces C in CtrlPos)
+                C.Contrl?.SetBounds(C.Left * Width / F.Width, C.Top * Height / F.Height, C.Width * Width / F.Width, C.Height * Height / F.Height);
         }
     }
 }
