@@ -329,11 +329,12 @@ namespace MEMORIALGERAL
                 XUTME[I] = Conversion.Val(ModMEMORIAL.K_MICREG.GetValue("E" + I % N));
             }
             ModMEMORIAL.K_MEMREG = Registry.CurrentUser.CreateSubKey(ModMEMORIAL.MEMREG);
+            ComboBox[] C = VARCOMBOS;
             for (int I = 0; I < VARNOMES.Length; I++)
             {
                 object V = ModMEMORIAL.K_MEMREG.GetValue(VARNOMES[I]);
                 if (V != null)
-                    VARCOMBOS[I].Text = V.ToString();
+                    C[I].Text = V.ToString();
             }
             LBPONTOS_ATUALIZA();
             SUB_PERIMETRO();
@@ -341,8 +342,9 @@ namespace MEMORIALGERAL
 
         public void SUB_MEMORIAL_GR_VAR()
         {
+            ComboBox[] C = VARCOMBOS;
             for (int I = 0; I < VARNOMES.Length; I++)
-                ModMEMORIAL.K_MEMREG.SetValue(VARNOMES[I], VARCOMBOS[I].Text);
+                ModMEMORIAL.K_MEMREG.SetValue(VARNOMES[I], C[I].Text);
         }
 
         private void FormMEMORIAL_FormClosing(object sender, FormClosingEventArgs e)
