@@ -245,9 +245,11 @@ namespace MEMORIALGERAL
 
         private void ComboBox1_TextChanged(object eventSender, EventArgs eventArgs)
         {
-            // SelectedIndex is -1 when the text is typed rather than picked, and indexing XLPONTO
-            // with it throws.
+            // Typed text picks no entry (SelectedIndex -1) and leaves the name as it is, as does a
+            // start with no polygon, which has no point to rename.
             int I = ComboBox1.SelectedIndex;
+            if (I < 0 || XNPT == 0)
+                return;
             // Only the first letter of the chosen entry is kept, e.g. "V-Vertice" gives "V", and
             // it replaces the first character of the point name while the rest is kept.
             string X = Strings.Mid(XLPONTO[I], 1, 1);
@@ -264,9 +266,11 @@ namespace MEMORIALGERAL
 
         private void ComboBox2_TextChanged(object eventSender, EventArgs eventArgs)
         {
-            // TextChanged also fires on typed text, when SelectedIndex is -1 and the lookup into
-            // XLSITUAX throws.
+            // TextChanged also fires on typed text, when SelectedIndex is -1 and TXTSITUACAO is
+            // left as it is.
             int I = ComboBox2.SelectedIndex;
+            if (I < 0)
+                return;
             TXTSITUACAO.Text = XLSITUAX[I];
         }
 

@@ -47,6 +47,9 @@ namespace MEMORIALGERAL.Tests
                     F.ComboBox3.Text, F.ComboBox5.Text, F.ComboBox6.Text, F.ComboBox7.Text, F.ComboBox8.Text, F.ComboBox9.Text, F.ComboBox11.Text, F.ComboBox10.Text });
                 Assert.Empty(F.LBPONTOS.Items);
                 Assert.Equal("0,000", F.TXTPERIMETRO.Text);
+                F.ComboBox1.SelectedIndex = 0;
+                F.ComboBox2.Text = "Rio";
+                Assert.Equal("", F.TXTSITUACAO.Text);
                 F.ComboBox2.SelectedIndex = 1;
                 Assert.Equal(" na margem esquerda do Córrego XXXX ", F.TXTSITUACAO.Text);
                 F.ComboBox7.SelectedIndex = 0;
@@ -97,6 +100,8 @@ namespace MEMORIALGERAL.Tests
             using (FormMEMORIAL F = Abre())
             {
                 F.LBPONTOS.SelectedIndex = 0;
+                F.ComboBox1.Text = "X";
+                Assert.Equal("V-01", F.XPONTO[0]);
                 F.ComboBox1.SelectedIndex = 0;
                 Assert.Equal("M-01", F.XPONTO[0]);
                 Assert.StartsWith("M-01", F.LBPONTOS.Items[4].ToString());
