@@ -1,10 +1,7 @@
 using Microsoft.VisualBasic;
 using MEMORIAL;
-using Microsoft.VisualBasic.CompilerServices;
 using Microsoft.Win32;
 using System;
-using System.Collections.Generic;
-using System.Runtime.CompilerServices;
 using System.Windows.Forms;
 
 
@@ -43,7 +40,7 @@ namespace MEMORIALGERAL
             XLPONTO[2] = "V-Vertice";
             XLPONTO[3] = "O-Paralelo";
             XLPONTO[4] = "R-Registro";
-            ComboBox1.Items.AddRange((Object[])XLPONTO);
+            ComboBox1.Items.AddRange(XLPONTO);
 
             XLSITUA[0] = "Estrada";
             XLSITUA[1] = "Corrego";
@@ -51,7 +48,7 @@ namespace MEMORIALGERAL
             XLSITUA[3] = "Propriedade";
             XLSITUA[4] = "Propriedade e Propriedade";
             XLSITUA[5] = "Outros";
-            ComboBox2.Items.AddRange((Object[])XLSITUA);
+            ComboBox2.Items.AddRange(XLSITUA);
 
             XLSITUAX[0] = " no limite da faixa de domínio da Estrada XXXX, que liga XXXX e YYYYY ";
             XLSITUAX[1] = " na margem esquerda do Córrego XXXX ";
@@ -79,7 +76,7 @@ namespace MEMORIALGERAL
             // SIRGAS2000 is the default datum; IDATUM and XDATUM must stay paired with the same
             // XLDATUM entry.
             IDATUM = 3;
-            ComboBox7.Items.AddRange((Object[])XLDATUM);
+            ComboBox7.Items.AddRange(XLDATUM);
             ComboBox7.Text = XLDATUM[IDATUM];
             XDATUM = XLDATUM[IDATUM];
 
@@ -91,7 +88,7 @@ namespace MEMORIALGERAL
             XLMC[5] = "63";
             XLMC[6] = "69";
             XLMC[7] = "75";
-            ComboBox4.Items.AddRange((Object[])XLMC);
+            ComboBox4.Items.AddRange(XLMC);
             ComboBox4.Text = "51";
             ComboBox3.Text = "S";
 
@@ -115,7 +112,7 @@ namespace MEMORIALGERAL
             XLESC[17] = "50000";
             XLESC[18] = "75000";
             XLESC[19] = "100000";
-            ComboBox5.Items.AddRange((Object[])XLESC);
+            ComboBox5.Items.AddRange(XLESC);
             ComboBox5.Text = "2000";
 
             XLFOR[0] = "A0";
@@ -124,7 +121,7 @@ namespace MEMORIALGERAL
             XLFOR[3] = "A2";
             XLFOR[4] = "A3";
             XLFOR[5] = "A4";
-            ComboBox6.Items.AddRange((Object[])XLFOR);
+            ComboBox6.Items.AddRange(XLFOR);
             ComboBox6.Text = "A0";
 
             XLNCDA[0] = "-1";
@@ -133,7 +130,7 @@ namespace MEMORIALGERAL
             XLNCDA[3] = "2";
             XLNCDA[4] = "3";
             XLNCDA[5] = "4";
-            ComboBox11.Items.AddRange((Object[])XLNCDA);
+            ComboBox11.Items.AddRange(XLNCDA);
             ComboBox11.Text = "0";
 
             XLNCDD[0] = "0";
@@ -141,7 +138,7 @@ namespace MEMORIALGERAL
             XLNCDD[2] = "2";
             XLNCDD[3] = "3";
             XLNCDD[4] = "4";
-            ComboBox8.Items.AddRange((Object[])XLNCDD);
+            ComboBox8.Items.AddRange(XLNCDD);
             ComboBox8.Text = "3";
 
             XLNCDC[0] = "0";
@@ -151,7 +148,7 @@ namespace MEMORIALGERAL
             XLNCDC[4] = "4";
             XLNCDC[5] = "5";
             XLNCDC[6] = "6";
-            ComboBox9.Items.AddRange((Object[])XLNCDC);
+            ComboBox9.Items.AddRange(XLNCDC);
             ComboBox9.Text = "3";
 
             XLMODMEM[0] = "GERAL-1     -Confrontante/Azimute/Distancia/Ponto/UTM N,E";
@@ -187,17 +184,17 @@ namespace MEMORIALGERAL
             XLMODMEM[30] = "TABULAR-UTM -Vertice/UTM:N,E/Azimute/Distancia/Confrontante";
             XLMODMEM[31] = "TABULAR-AM  -Vertices/Distancia/Azimute/MC/UTM:E,N/Confrontante";
             XLMODMEM[32] = "*OUTROS*";
-            ComboBox10.Items.AddRange((Object[])XLMODMEM);
+            ComboBox10.Items.AddRange(XLMODMEM);
             // "GERAL" matches no item exactly, so it is only the displayed text and no template is
             // selected yet.
             ComboBox10.Text = "GERAL";
 
             // These fallbacks only matter if the defaults set above are cleared before this point.
-            if (Operators.CompareString(ComboBox5.Text, "", false) == 0)
+            if (ComboBox5.Text == "")
                 ComboBox5.Text = "2000";
-            if (Operators.CompareString(ComboBox6.Text, "", false) == 0)
+            if (ComboBox6.Text == "")
                 ComboBox6.Text = "A0";
-            if (Operators.CompareString(ComboBox10.Text, "", false) == 0)
+            if (ComboBox10.Text == "")
                 ComboBox10.Text = "GERAL";
 
             // Settings are read and then written back in this order, so values loaded by
@@ -219,11 +216,10 @@ namespace MEMORIALGERAL
         /// </summary>
         public void RESIZEFORM()
         {
-            int I;
             // One slot more than there are controls: the last slot holds the form's own bounds, so
             // a form with 10 controls gets indexes 0 to 9 for them and 10 for the form.
-            CtrlPos = new ControlPlaces[checked(Controls.Count + 1)];
-            I = 0;
+            CtrlPos = new ControlPlaces[Controls.Count + 1];
+            int I = 0;
             // The order here follows the Controls collection, so saved positions line up with
             // controls only while that collection is not reordered between capture and use.
             foreach (Control Ctrl in Controls)
@@ -233,14 +229,14 @@ namespace MEMORIALGERAL
                 CtrlPos[I].Top = Ctrl.Top;
                 CtrlPos[I].Width = Ctrl.Width;
                 CtrlPos[I].Height = Ctrl.Height;
-                I = checked(I + 1);
+                I++;
             }
             // UBound gives the highest index, which is the extra slot left after the loop; its
             // Contrl field stays unset.
-            CtrlPos[Information.UBound((Array)CtrlPos, 1)].Left = Left;
-            CtrlPos[Information.UBound((Array)CtrlPos, 1)].Top = Top;
-            CtrlPos[Information.UBound((Array)CtrlPos, 1)].Width = Width;
-            CtrlPos[Information.UBound((Array)CtrlPos, 1)].Height = Height;
+            CtrlPos[Information.UBound(CtrlPos, 1)].Left = Left;
+            CtrlPos[Information.UBound(CtrlPos, 1)].Top = Top;
+            CtrlPos[Information.UBound(CtrlPos, 1)].Width = Width;
+            CtrlPos[Information.UBound(CtrlPos, 1)].Height = Height;
         }
 
         private void ComboBox1_TextChanged(object eventSender, EventArgs eventArgs)
@@ -258,8 +254,8 @@ namespace MEMORIALGERAL
             // The first and last points are the same vertex of a closed boundary, so editing
             // either one copies the name to the other.
             if (ILBP == 0)
-                XPONTO[checked(XNPT - 1)] = XPONTO[ILBP];
-            if (ILBP == checked(XNPT - 1))
+                XPONTO[XNPT - 1] = XPONTO[ILBP];
+            if (ILBP == XNPT - 1)
                 XPONTO[0] = XPONTO[ILBP];
             LBPONTOS_ATUALIZA();
         }
@@ -276,7 +272,6 @@ namespace MEMORIALGERAL
 
         private void ComboBox3_SelectedIndexChanged(object sender, EventArgs e)
         {
-            int I = ComboBox3.SelectedIndex;
         }
 
         private void ComboBox7_SelectedIndexChanged(object sender, EventArgs e)
@@ -291,7 +286,7 @@ namespace MEMORIALGERAL
         {
             // Index 0 of ComboBox11 holds "-1", so subtracting one turns the selected position
             // into the value shown; selecting "2" (index 3) gives NCDA = 2.
-            NCDA = checked(ComboBox11.SelectedIndex - 1);
+            NCDA = ComboBox11.SelectedIndex - 1;
             LBPONTOS_ATUALIZA();
             SUB_PERIMETRO();
         }
